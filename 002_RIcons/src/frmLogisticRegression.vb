@@ -324,7 +324,7 @@ fml = as.formula(fml)
             retStr &= <RScript>
 model = multinom(formula=fml,data=input1,weight=weight)
 model.summary = summary(model,Wald.ratio=T)
-multiFlag = (class(model.summary$coefficients)=="matrix")
+multiFlag = (class(model.summary$coefficients)[1]=="matrix")
 
 g=function(summary.multi){
     x=summary.multi$coefficients
@@ -368,7 +368,7 @@ lowerFml = "~1"
 initModel = multinom(formula=fml,data=input1,weight=weight)
 model = stepAIC(initModel,scope=list(upper=upperFml,lower=lowerFml),keep=f,direction=dir)
 model.summary = summary(model,Wald.ratio=T)
-multiFlag = (class(model.summary$coefficients)=="matrix")
+multiFlag = (class(model.summary$coefficients)[1]=="matrix")
 
 tmp = as.matrix(predict(model,input1,type="probs"))
 if(multiFlag){

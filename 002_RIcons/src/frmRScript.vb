@@ -382,7 +382,7 @@ Public Class frmRScript
         Dim dt As DataTable = DirectCast(DataGridViewInput.DataSource, DataTable)
         ' データ行の追加
         dt.Rows.Clear()
-        For Each str In inputTables
+        For Each str As String In inputTables
             dt.Rows.Add(str)
         Next
         DataGridViewInput.DataSource = dt
@@ -390,7 +390,7 @@ Public Class frmRScript
         dt = DirectCast(DataGridViewOutput.DataSource, DataTable)
         ' データ行の追加
         dt.Rows.Clear()
-        For Each str In outputTables
+        For Each str As String In outputTables
             dt.Rows.Add(str)
         Next
 
@@ -633,6 +633,7 @@ Public Class frmRScript
 
         'VAPアイコン設定再設定
         m_vmsObj.setIOInfoS(readDfList.Count, readDfList.ToArray, False, outDfList.Count, outDfList.ToArray, False)
+        DialogResult = DialogResult.OK
         Me.Close()
     End Sub
     ''' <summary>

@@ -125,18 +125,55 @@ Public Class frmTimeSeries
         Return (True)
     End Function
 
+    ''' <summary>
+    ''' ダイアログの既定値に戻す。
+    ''' </summary>
     Private Sub initParam()
-
+        ComboBoxColSelectTarget.SelectedIndex = 0
+        For i As Integer = 0 To DataGridViewColSelectPredictor.RowCount - 1
+            DataGridViewColSelectPredictor.uncheck(i)
+        Next
+        CheckBoxARIMA.Checked = False
+        CheckBoxSeasonal.Checked = False
+        For Each param In arimaParams()
+            param.Value.Value = If(param.Key = "季節成分.周期", 12, If(param.Key.EndsWith(".AR"), 1, 0))
+        Next
+        CheckBoxMA.Checked = False
+        TextBoxMAInterval.Text = ""
     End Sub
 
     ''' <summary>
-    ''' Both the normal path and the error handler end in initParam, so the form is set up the same
-    ''' way either way; the return value only tells which path ran.
+    ''' 保存する ARIMA の次数の設定キーと入力欄。
+    ''' </summary>
+    Private Function arimaParams() As Dictionary(Of String, NumericUpDownNotNull)
+        Return New Dictionary(Of String, NumericUpDownNotNull) From {
+            {"ARIMA.AR", NumericUpDownNotNullARIMA_AR}, {"ARIMA.I", NumericUpDownNotNullARIMA_I}, {"ARIMA.MA", NumericUpDownNotNullARIMA_MA},
+            {"季節成分.AR", NumericUpDownNotNullSeasonal_AR}, {"季節成分.I", NumericUpDownNotNullSeasonal_I}, {"季節成分.MA", NumericUpDownNotNullSeasonal_MA},
+            {"季節成分.周期", NumericUpDownNotNullSeasonal_period}}
+    End Function
+
+    ''' <summary>
+    ''' Restores the settings that writeIfo saved; a missing or unreadable one resets the form through
+    ''' initParam.
     ''' </summary>
     Private Function readIfo() As Boolean
         Dim errMsg As String = ""
+        Dim str As String = ""
         On Error GoTo ERROR_RETURN
-        initParam()
+        If Not ComboBoxColSelectTarget.readIfo(m_vmsObj, "目的変数") Then GoTo ERROR_RETURN
+        If Not DataGridViewColSelectPredictor.readIfo(m_vmsObj, "回帰成分") Then GoTo ERROR_RETURN
+        If Not m_vmsObj.readInfoMsg("ARIMA", str) Then GoTo ERROR_RETURN
+        CheckBoxARIMA.Checked = (str = "あり")
+        If Not m_vmsObj.readInfoMsg("季節成分", str) Then GoTo ERROR_RETURN
+        CheckBoxSeasonal.Checked = (str = "あり")
+        For Each param In arimaParams()
+            If Not m_vmsObj.readInfoMsg(param.Key, str) Then GoTo ERROR_RETURN
+            param.Value.Value = CDec(str)
+        Next
+        If Not m_vmsObj.readInfoMsg("移動平均", str) Then GoTo ERROR_RETURN
+        CheckBoxMA.Checked = (str = "あり")
+        If Not m_vmsObj.readInfoMsg("移動平均区間", str) Then GoTo ERROR_RETURN
+        TextBoxMAInterval.Text = str
         Return (True)
 ERROR_RETURN:
         initParam()
@@ -144,10 +181,18 @@ ERROR_RETURN:
     End Function
 
     ''' <summary>
-    ''' Called by run before the script is built; always returns True.
+    ''' Saves the dialog state under the keys readIfo reads; called by run before the script is built.
     ''' </summary>
     Private Function writeIfo() As Boolean
-        m_vmsObj.writeInfoMsg("test", "test")
+        ComboBoxColSelectTarget.writeIfo(m_vmsObj, "目的変数")
+        DataGridViewColSelectPredictor.writeIfo(m_vmsObj, "回帰成分")
+        m_vmsObj.writeInfoMsg("ARIMA", If(CheckBoxARIMA.Checked, "あり", "なし"))
+        m_vmsObj.writeInfoMsg("季節成分", If(CheckBoxSeasonal.Checked, "あり", "なし"))
+        For Each param In arimaParams()
+            m_vmsObj.writeInfoMsg(param.Key, param.Value.Value.ToString)
+        Next
+        m_vmsObj.writeInfoMsg("移動平均", If(CheckBoxMA.Checked, "あり", "なし"))
+        m_vmsObj.writeInfoMsg("移動平均区間", TextBoxMAInterval.Text)
         m_vmsObj.writeInfoMsgClose(0, Split(""))
         Return (True)
     End Function
@@ -356,7 +401,7 @@ fit = window(x-res,start=ncond+1)
 dw = sum(diff(res)^2)/sum(res^2)
 rcoef = cor(x,x-res);
 arima.summary = data.frame(名前=c("AIC","Durbin-Watson","重相関係数"),値=c(model$aic,dw,rcoef))
-arima.result = data.frame(ARIMA.予測 = data.frame(c(rep(NA,ncond),fit)))
+arima.result = data.frame(ARIMA.予測 = c(rep(NA,ncond),fit))
             </RScript>.Value
         Return (script)
     End Function

@@ -37,7 +37,7 @@ Public Class ComboBoxColSelect
     Public Function initialize(ByRef vmsobj As Object, _
                                ByVal tableID As Integer, _
                                ByVal filter As VAPCommon.VAPColFilter, _
-                               ByVal addNone As Boolean, _
+                               Optional ByVal addNone As Boolean = False, _
                                Optional ByRef _dgv As DataGridViewColSelect = Nothing) As Boolean
 
         Dim colNames() As String, i As Integer
