@@ -3,8 +3,6 @@ Imports IconBase2
 Imports NodeHost
 Imports VMSDLLNode
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 ''' <summary>
 ''' A work folder with its stand-in host, and the steps the host program takes with a node.
 ''' </summary>
