@@ -167,10 +167,8 @@ Public Class HostObject
         Return True
     End Function
 
+    ''' <summary>Each writeInfoMsg is saved at once: nothing is left to close.</summary>
     Public Function writeInfoMsgClose(ByVal n As Integer, ByVal extra As String()) As Boolean
-        For i As Integer = 0 To Math.Min(n, extra.Length) - 1
-            writeInfoMsg("extra" & (i + 1), extra(i))
-        Next
         Return True
     End Function
 
