@@ -55,19 +55,21 @@ Public Class RScriptTests
         Dim node As New clsStartRScript
         t.Load(node)
         Dim form = TestHost.FormOf(node)
-        Dim messages As String = ""
+        Dim messages As String = "", refusedLine As String = "", runLine As String = Nothing
         TestHost.ShowWith(form, Function() node.show(),
                           Sub()
                               Dim line = TestHost.Find(Of TextBox)(form, "TextBoxOneLine")
                               line.Text = "x = ("
                               TestHost.Find(Of Button)(form, "ButtotOneLine").PerformClick()
-                              Assert.Equal("x = (", line.Text)
+                              refusedLine = line.Text
                               line.Text = "cat(6 * 7)"
                               TestHost.Find(Of Button)(form, "ButtotOneLine").PerformClick()
-                              Assert.Equal("", line.Text)
+                              runLine = line.Text
                               messages = TestHost.Find(Of RichTextBox)(form, "RichTextBoxMessage").Text
                               TestHost.Find(Of Button)(form, "ButtonCancel").PerformClick()
                           End Sub)
+        Assert.Equal("x = (", refusedLine)
+        Assert.Equal("", runLine)
         Assert.Contains("unexpected end of input", messages)
         Assert.Contains("スクリプトが正しくありません。", messages)
         Assert.Contains("42", messages)

@@ -70,12 +70,14 @@ Public Class RegressionTests
         Dim node As New clsStartLinearRegression
         t.Load(node)
         Dim form = TestHost.FormOf(node)
+        Dim openAfterOK As Boolean
         Dim boxes = TestHost.ShowWith(form, Function() node.show(),
                                       Sub()
                                           TestHost.Find(Of Button)(form, "ButtonOK1").PerformClick()
-                                          Assert.True(form.Visible)
+                                          openAfterOK = form.Visible
                                           TestHost.Find(Of Button)(form, "ButtonCancel1").PerformClick()
                                       End Sub)
+        Assert.True(openAfterOK)
         Assert.Contains(boxes, Function(b) b.Contains("説明変数を1つ以上選択してください。"))
         Assert.True(node.paramFormCancelIsPushed())
         Assert.False(t.Host.runisOK)

@@ -38,10 +38,6 @@ Public Class HostObject
     End Sub
 
     ' ---- ports ----
-    Private Shared Function firstNames(ByVal n As Integer, ByVal names As String()) As String()
-        Return names.Take(n).ToArray()
-    End Function
-
     Public Sub setIOInfo(ByVal nIn As Integer, ByVal inNames As String(), ByVal inChangeable As Boolean, ByVal nOut As Integer, ByVal outNames As String(), ByVal outChangeable As Boolean,
                          ByVal iconName As String, ByVal helpContext As String)
         m_helpContext = helpContext
@@ -59,12 +55,12 @@ Public Class HostObject
     End Sub
 
     Public Sub doAddonChangeInput(ByVal key As Short, ByVal n As Integer, ByVal names As String())
-        m_inputNames = firstNames(n, names)
+        m_inputNames = names.Take(n).ToArray()
         Console.WriteLine("inputs: " & String.Join(", ", m_inputNames))
     End Sub
 
     Public Sub doAddonChangeOutput(ByVal key As Short, ByVal n As Integer, ByVal names As String())
-        m_outputNames = firstNames(n, names)
+        m_outputNames = names.Take(n).ToArray()
         Console.WriteLine("outputs: " & String.Join(", ", m_outputNames))
     End Sub
 
