@@ -71,5 +71,14 @@ Public Class IconBase2Tests
         t.Settings("col", "gone")
         Assert.False(combo.readIfo(t.Host, "col"))
         Assert.Equal(0, combo.SelectedIndex)
+
+        ' A saved name that begins an earlier column's name still restores its own column.
+        Dim prefixed As New TestHost("score2,score" & vbLf & "1,2" & vbLf)
+        Dim other As New ComboBoxColSelect
+        form.Controls.Add(other)
+        other.initialize(prefixed.Host, 0, VAPCommon.VAPColFilter.acfAllLabel)
+        prefixed.Settings("col", "score")
+        Assert.True(other.readIfo(prefixed.Host, "col"))
+        Assert.Equal("score", other.Text)
     End Sub
 End Class

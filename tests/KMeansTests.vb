@@ -46,4 +46,35 @@ Public Class KMeansTests
         Assert.Contains("Kmeans の実行に失敗しました。", t.Messages.ToString())
         Assert.False(node.callDotNetDLLMethod(New Object() {"checkResultExits"})(0))
     End Sub
+
+    ''' <summary>A host whose program folder, the work folder, holds no KMeansDLL.dll.</summary>
+    Private Class HostWithoutLibrary
+        Inherits NodeHost.HostObject
+        Private ReadOnly m_folder As String
+
+        Public Sub New(ByVal workDir As String, ByVal tables As String())
+            MyBase.New(workDir, tables)
+            m_folder = workDir
+        End Sub
+
+        Public Shadows Function SystemCmd() As String
+            Return m_folder
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub MissingLibraryFailsTheRunInsteadOfWaiting()
+        Dim t As New TestHost(Groups())
+        Dim host As New HostWithoutLibrary(t.WorkDir, {t.Host.getInputVdtFile(0)})
+        host.writeInfoMsg("input_vdt_file", "")
+        host.writeInfoMsg("cluster_num", "3")
+        Dim node As New KMeanspp.KMeanspp
+        node.initSet(host)
+        Assert.True(node.loadObject(host))
+        Dim run = Task.Run(Function() node.run())
+        Assert.True(run.Wait(30000))
+        Assert.False(run.Result)
+        Assert.False(host.runisOK)
+        Assert.Contains("KMeansDLL.dll", t.Messages.ToString())
+    End Sub
 End Class

@@ -54,10 +54,14 @@ Public Class PredictTests
     End Sub
 
     <Fact>
-    Public Sub UnknownModelTypeFailsToLoad()
+    Public Sub UnknownModelTypeFailsToLoadAndToRun()
         Dim t As New TestHost("""x""" & vbLf & "1" & vbLf, """model"",""path""" & vbLf & """ARIMA model(arima)"",""none.Rdata""" & vbLf)
         Dim node As New clsStartPredict
         node.initSet(t.Host)
         Assert.False(node.loadObject(t.Host))
+        ' A host that runs the step anyway gets a failed run, not an exception.
+        Assert.False(node.run())
+        Assert.False(t.Host.runisOK)
+        Assert.False(node.paramFormCancelIsPushed())
     End Sub
 End Class

@@ -50,6 +50,43 @@ Public Class RScriptTests
     End Sub
 
     <Fact>
+    Public Sub FullRunLoadsAnAddedInputKeepsItsResultThroughOKAndAScriptThatDoesNotParseMarksNone()
+        Dim t As New TestHost(Linear(), Classes())
+        File.WriteAllText(Path.Combine(t.WorkDir, "vdmNode1.R.ifo"), "## R-Script" & vbCrLf & "入力テーブル名=d" & vbCrLf & "出力テーブル名=top" & vbCrLf &
+                          "定義=" & vbCrLf & "$$$start" & vbCrLf & "top = head(d, 3)" & vbCrLf & "$$$end" & vbCrLf, Encoding.GetEncoding(932))
+        Dim node As New clsStartRScript
+        t.Load(node)
+        Dim form = TestHost.FormOf(node)
+        Dim loaded As String = ""
+        TestHost.ShowWith(form, Function() node.show(),
+                          Sub()
+                              DirectCast(TestHost.Find(Of DataGridView)(form, "DataGridViewInput").DataSource, DataTable).Rows.Add("e")
+                              TestHost.Find(Of Button)(form, "ButtonLoad").PerformClick()
+                              TestHost.Find(Of TextBox)(form, "TextBoxOneLine").Text = "cat('rows', nrow(e))"
+                              TestHost.Find(Of Button)(form, "ButtotOneLine").PerformClick()
+                              loaded = TestHost.Find(Of RichTextBox)(form, "RichTextBoxMessage").Text
+                              TestHost.Find(Of Control)(form, "TextBoxScript").Text = "top = head(e, 4)"
+                              TestHost.Find(Of Button)(form, "ButtonRun").PerformClick()
+                              TestHost.Find(Of Button)(form, "ButtonOK").PerformClick()
+                          End Sub)
+        Assert.Contains("rows 30", loaded)
+        Assert.Equal(4, t.Output("top").Rows.Count)
+
+        node = New clsStartRScript
+        t.Load(node)
+        form = TestHost.FormOf(node)
+        Dim before As Integer = t.Messages.Length
+        TestHost.ShowWith(form, Function() node.show(),
+                          Sub()
+                              TestHost.Find(Of Control)(form, "TextBoxScript").Text = "top = head(e,"
+                              TestHost.Find(Of Button)(form, "ButtonRun").PerformClick()
+                              TestHost.Find(Of Button)(form, "ButtonCancel").PerformClick()
+                          End Sub)
+        Assert.Contains("スクリプトが正しくありません。", t.Messages.ToString(before, t.Messages.Length - before))
+        Assert.DoesNotContain("has result: True", t.Messages.ToString(before, t.Messages.Length - before))
+    End Sub
+
+    <Fact>
     Public Sub LineWithASyntaxErrorIsRefused()
         Dim t As New TestHost(Linear())
         Dim node As New clsStartRScript

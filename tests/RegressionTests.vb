@@ -29,7 +29,7 @@ Public Class RegressionTests
         Assert.Equal(-3.0, coef("x2"), 1)
         Dim result = t.Output("result")
         Assert.Equal({"y", "x1", "x2", "w", "y.予測", "残差"}, result.Names)
-        Assert.Equal(Num(result.Rows(0)(4)) - Num(result.Rows(0)(0)), Num(result.Rows(0)(5)), 6)
+        Assert.Equal(Num(result.Rows(0)(0)) - Num(result.Rows(0)(4)), Num(result.Rows(0)(5)), 6)
         Assert.Equal("Linear Models(lm)", t.Output("model").Rows(0)(0))
         Assert.Equal(1, t.Output("value").Rows.Count)
 
@@ -82,6 +82,19 @@ Public Class RegressionTests
         Assert.True(node.paramFormCancelIsPushed())
         Assert.False(t.Host.runisOK)
         Assert.False(File.Exists(Path.Combine(t.WorkDir, "vdmNode1.result.vdt")))
+    End Sub
+
+    <Fact>
+    Public Sub SettingsThatFailToLoadLeaveNoPredictorChecked()
+        ' More predictor rows than the grid has columns, and a response that is gone.
+        Dim table As String = """g"",""a"",""b"",""c"",""d"",""e""" & vbLf & """A"",1,2,3,4,5" & vbLf
+        For Each node As Object In {New clsStartLinearRegression, New clsStartLogisticRegression}
+            Dim t As New TestHost(table)
+            t.Settings("説明変数1", "d", "説明変数2", "e", "説明変数.数", "2", "目的変数", "gone")
+            Assert.True(t.Load(node))
+            Dim grid = TestHost.Find(Of DataGridViewColSelect)(TestHost.FormOf(node), "DataGridViewPredictor")
+            Assert.All(Enumerable.Range(0, grid.RowCount), Sub(i) Assert.False(grid.checked(i)))
+        Next
     End Sub
 
     <Fact>

@@ -203,40 +203,44 @@ Public Class KMeanspp
             End If
 
             ' An exception while reading is only printed, and the file is then rewritten from the
-            ' lines gathered so far.
-            rd.Close()
+            ' lines gathered so far; the reader is closed either way.
         Catch ex As Exception
             print(ex.Message)
+        Finally
+            rd.Close()
         End Try ''
         Dim outInfoWriter As System.IO.StreamWriter
         ' Append is False, so the settings file is replaced rather than extended.
         outInfoWriter = New System.IO.StreamWriter(ifo, False, System.Text.Encoding.GetEncoding(932))
-        ''書き出し
-        outInfoWriter.Write(Trim(newString.ToString()))  ''末端の空白・改行等取り除き
+        Try
+            ''書き出し
+            outInfoWriter.Write(Trim(newString.ToString()))  ''末端の空白・改行等取り除き
 
-        Dim sampleNum As Integer = 0
-        Dim i As Integer
-        Dim nDim As Integer = 0
-        Dim data_name() As String = New String() {}
-        Dim data_dim() As Short = New Short() {}
-        Dim line2 As String
-        ''ログファイル++
-        '入力データ次元数を得る
-        m_vmsObj.getDataSheetInfo(0, sampleNum, nDim, data_name, data_dim)
-        ' data_name(0) is read before any length check, so the sheet must report at least one
-        ' column. The pairs are joined as name,dim; for columns x and y with dimension 1 and nDim
-        ' 2, the result is "x,1,y,1".
-        line2 = data_name(0) + "," + data_dim(0).ToString()
-        If data_name.Length > 1 Then
-            For i = 1 To nDim - 1
-                line2 = line2 + "," + data_name(i) + "," + data_dim(i).ToString()
-            Next
-        End If
-        ''ログファイルに追記
-        outInfoWriter.WriteLine("input=" + line2)
-        ' The writer is closed here, before the native call, so the native side reads the updated
-        ' settings file.
-        outInfoWriter.Close()
+            Dim sampleNum As Integer = 0
+            Dim i As Integer
+            Dim nDim As Integer = 0
+            Dim data_name() As String = New String() {}
+            Dim data_dim() As Short = New Short() {}
+            Dim line2 As String
+            ''ログファイル++
+            '入力データ次元数を得る
+            m_vmsObj.getDataSheetInfo(0, sampleNum, nDim, data_name, data_dim)
+            ' data_name(0) is read before any length check, so the sheet must report at least one
+            ' column. The pairs are joined as name,dim; for columns x and y with dimension 1 and nDim
+            ' 2, the result is "x,1,y,1".
+            line2 = data_name(0) + "," + data_dim(0).ToString()
+            If data_name.Length > 1 Then
+                For i = 1 To nDim - 1
+                    line2 = line2 + "," + data_name(i) + "," + data_dim(i).ToString()
+                Next
+            End If
+            ''ログファイルに追記
+            outInfoWriter.WriteLine("input=" + line2)
+        Finally
+            ' The writer is closed here, before the native call, so the native side reads the updated
+            ' settings file.
+            outInfoWriter.Close()
+        End Try
         ''---------
         Dim st2 As String
         st2 = ""
@@ -290,11 +294,13 @@ Public Class KMeanspp
         End Try
         Dim retVal As Integer = 0
         Try
-            ' Exceptions from starting the run are only printed, and the wait loop below still
-            ' runs.
+            ' An exception from starting the run is printed and the run fails, since nothing was
+            ' started that the wait loop below could wait for.
             m_dllRunNode.startRuning(funcName, dllPath, m_dllArgs.argIntLen, m_dllArgs.argDblLen, m_dllArgs.argLngLen, ifo, st2, m_dllArgs.intArgs, m_dllArgs.dblArgs, m_dllArgs.lngArgs, retVal, m_statusFile, m_answerFile, m_stopFile)
         Catch ex As Exception
             print(ex.ToString())
+            m_vmsObj.runisOK = False
+            Return False
         End Try
 
         '

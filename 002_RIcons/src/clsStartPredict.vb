@@ -72,15 +72,16 @@ Public Class clsStartPredict
     'アイコンクリック＆OKボタンクリック時に呼ばれる
     Public Function run() As Boolean
         ' The form predicts from the resolved model path, and its outcome is handed back to the
-        ' host through runisOK as well as returned.
-        Dim formResult As Boolean = theForm.predict(m_modelPath)
+        ' host through runisOK as well as returned. Without a loaded model there is no form, and
+        ' the run fails.
+        Dim formResult As Boolean = theForm IsNot Nothing AndAlso theForm.predict(m_modelPath)
         m_vmsObj.runisOK = formResult
         Return formResult
     End Function
 
     '実行時にCancelボタンがクリックされていたらTrue
     Public Function paramFormCancelIsPushed() As Boolean
-        Return theForm.isCancelled
+        Return theForm IsNot Nothing AndAlso theForm.isCancelled
     End Function
 
     '===================================================================================================

@@ -60,11 +60,10 @@ Public Class frmLinearRegression
     End Function
 
     ''' <summary>
-    ''' Restores every control to the same defaults that loadObject sets. The loop bound comes from
-    ''' the grid's column count, not its row count.
+    ''' Restores every control to the same defaults that loadObject sets.
     ''' </summary>
     Private Sub initParam()
-        For i As Integer = 0 To DataGridViewPredictor.Columns.Count - 1
+        For i As Integer = 0 To DataGridViewPredictor.RowCount - 1
             DataGridViewPredictor.uncheck(i)
         Next
 
@@ -301,8 +300,8 @@ fml = as.formula(fml)
 </RScript>.Value
         End If
 
-        ' The user-specified method is a single lm fit. Residuals are computed as fitted minus
-        ' observed, and the prediction column is renamed to the response name plus .予測. result3 is
+        ' The user-specified method is a single lm fit. Residuals are computed as observed minus
+        ' fitted, and the prediction column is renamed to the response name plus .予測. result3 is
         ' one row, with the multiple correlation taken as the square root of R².
         If RadioButtonUser.Checked Then
             RScript &= <RScript>
@@ -310,7 +309,7 @@ model = lm(formula=fml, data=input1, weight=weight)
 model.summary = summary(model)
 
 fit = predict(model,input1)
-res = fit-input1[,responseColName]
+res = input1[,responseColName]-fit
 result1 = data.frame(input1,予測=fit,残差=res)
 names(result1)[ncol(input1)+1] = paste(responseColName,"予測",sep=".")
 
@@ -339,7 +338,7 @@ model = stepAIC(initModel,scope=list(upper=upperFml,lower=lowerFml),keep=summary
 model.summary = summary(model)
 
 fit = predict(model,input1)
-res = fit-input1[,responseColName]
+res = input1[,responseColName]-fit
 result1 = data.frame(input1,予測=fit,残差=res)
 names(result1)[ncol(input1)+1] = paste(responseColName,"予測",sep=".")
 

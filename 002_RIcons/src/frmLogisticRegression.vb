@@ -61,7 +61,7 @@ Partial Public Class frmLogisticRegression
     ''' </summary>
     Private Sub initParam()
         'すべてのダイアログの操作を初期値にセット
-        For row As Integer = 0 To DataGridViewpredictor.Columns.Count - 1
+        For row As Integer = 0 To DataGridViewpredictor.RowCount - 1
             DataGridViewpredictor.uncheck(row)
         Next
         ComboBoxResponse.SelectedIndex = 0

@@ -561,8 +561,8 @@ Public Class frmRScript
     ''' Full run. The output file paths are computed from the current names first. Then parent nodes
     ''' are run, the names are pushed to the host, R is restarted so only the loaded inputs and this
     ''' script shape the session, the inputs are loaded, and the whole script is run. After that the
-    ''' old node result is dropped, the output frames are written to the paths, and the node is
-    ''' flagged as having a result.
+    ''' old node result is dropped; only when the script ran (it parsed) are the output frames
+    ''' written to the paths and the node flagged as having a result.
     ''' </summary>
     Private Sub runAndSaveRedultVdt()
         Dim RDataFrames As List(Of String) = getOutputRDataFrames()
@@ -581,6 +581,7 @@ Public Class frmRScript
         loadData()
         runScript(TextBoxScript.Text)
         m_vmsObj.forgetVdmNodeResult(m_vmsObj.getMyIconKey)
+        If compareRScript(executedScript, New RScript(Me)) = False Then Exit Sub
 
         '結果を保存する
         RInterface.writeVdt(RDataFrames.ToArray, filepaths)
@@ -660,8 +661,8 @@ Public Class frmRScript
 
     ''' <summary>
     ''' Always rewrites the definition file. Only when the state differs from previousScript does it
-    ''' take a new snapshot and drop the node's result, because the saved definition no longer
-    ''' matches that result.
+    ''' take a new snapshot, and then it drops the node's result unless that result came from running
+    ''' this same state, because otherwise the saved definition no longer matches that result.
     ''' </summary>
     Private Sub saveScript()
         'スクリプト保存
@@ -670,7 +671,7 @@ Public Class frmRScript
         If compareRScript(previousScript, New RScript(Me)) = False Then
             '異なっていれば中止で設定をもどしておく
             previousScript = New RScript(Me)
-            m_vmsObj.forgetVdmNodeResult(m_vmsObj.getMyIconKey)
+            If compareRScript(executedScript, previousScript) = False Then m_vmsObj.forgetVdmNodeResult(m_vmsObj.getMyIconKey)
         End If
 
         RInterface.printMessageToVAP("スクリプトを保存しました。")
@@ -683,7 +684,7 @@ Public Class frmRScript
     End Sub
 
     ''' <summary>
-    ''' The host info is fetched before setIOInfo updates the names. readDatas is then sized to
+    ''' The host info is fetched after setIOInfo has pushed the names. readDatas is then sized to
     ''' nColumn entries: extra entries are cut off, and missing ones are padded with Nothing.
     ''' nColumn 0 gives an empty array. Nothing is sent to R when setIOInfo fails.
     ''' </summary>
@@ -692,7 +693,6 @@ Public Class frmRScript
         Dim nColumn As Short = 0
         Dim readDatas() As String = {}
         Dim RDataFrames As String = ""
-        m_vmsObj.getAddonCurrentInfo(iconKey, nColumn, readDatas, RDataFrames)
 
         Dim RDataFrameList As List(Of String) = getInputRDataFrames()
 
@@ -700,6 +700,7 @@ Public Class frmRScript
             'テーブル読み込み失敗のメッセージは表示した
             Exit Sub
         End If
+        m_vmsObj.getAddonCurrentInfo(iconKey, nColumn, readDatas, RDataFrames)
 
         ReDim Preserve readDatas(nColumn - 1)
 
@@ -1030,13 +1031,17 @@ Public Class frmRScript
         Dim p As System.Diagnostics.Process
         p = System.Diagnostics.Process.Start(path)
 
-        'エラー出力が存在すれば表示
-        Dim err As String = p.StandardError.ReadToEnd()
+        'エラー出力が存在すれば表示。ビューアの終了を待たずに戻り、終了後にこの UI スレッドで表示する。
+        p.StandardError.ReadToEndAsync().ContinueWith(
+            Sub(t)
+                Dim err As String = t.Result
+                p.Dispose()
 
-        If err Is Nothing = False AndAlso err <> "" Then
-            m_vmsObj.printMsgToVMS("結果表示に失敗しました。")
-            m_vmsObj.printMsgToVMS(err)
-        End If
+                If err Is Nothing = False AndAlso err <> "" Then
+                    m_vmsObj.printMsgToVMS("結果表示に失敗しました。")
+                    m_vmsObj.printMsgToVMS(err)
+                End If
+            End Sub, System.Threading.Tasks.TaskScheduler.FromCurrentSynchronizationContext())
     End Sub
 
     Private Sub ButtonViewTable_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonViewTable.Click

@@ -118,9 +118,9 @@ Public Class ComboBoxColSelect
 
         If Not vmsObj.readInfoMsg(prefix, str) Then Return False
 
-        ' FindString matches the first item that starts with the saved text, ignoring case; e.g.
-        ' saved Age selects Age2 if Age2 is listed before Age.
-        idx = FindString(str)
+        ' FindStringExact matches the first item equal to the saved text, ignoring case; e.g.
+        ' saved Age selects Age even if Age2 is listed before it.
+        idx = FindStringExact(str)
         If idx >= 0 Then
             SelectedIndex = idx
         Else

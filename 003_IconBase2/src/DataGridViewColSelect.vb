@@ -128,8 +128,8 @@ Public Class DataGridViewColSelect
         Dim r2 As Integer
         Dim r3 As Integer
 
-        ' Shift キーが押されている場合だけ処理。
-        If c1 <> c2 OrElse (Control.ModifierKeys And Windows.Forms.Keys.Shift) <> Windows.Forms.Keys.Shift Then Exit Sub
+        ' Shift キーが押されている場合だけ処理。ヘッダ行 (-1) は対象外。
+        If c1 <> c2 OrElse e.RowIndex < 0 OrElse (Control.ModifierKeys And Windows.Forms.Keys.Shift) <> Windows.Forms.Keys.Shift Then Exit Sub
 
         ' EditedFormattedValue picks up a checkbox toggled but not yet committed, so the anchor's
         ' displayed state is what gets copied.

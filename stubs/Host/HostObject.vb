@@ -192,8 +192,9 @@ Public Class HostObject
     ''' <summary>The connected inputs: their count, table files and names (comma separated).</summary>
     Public Sub getAddonCurrentInfo(ByRef key As Short, ByRef nTables As Short, ByRef tableFiles As String(), ByRef names As String)
         key = getMyIconKey()
-        nTables = CShort(m_tables.Length)
-        tableFiles = m_tables
+        ' One entry a declared input port: the table given for it, or Nothing where none is.
+        nTables = CShort(m_inputNames.Length)
+        tableFiles = Enumerable.Range(0, nTables).Select(Function(i) If(i < m_tables.Length, m_tables(i), Nothing)).ToArray()
         names = String.Join(",", m_inputNames)
     End Sub
 

@@ -1,6 +1,6 @@
-' Stand-in for VMSDLLNode, the interop of the host's run server (not to be had here). startRuning runs
-' the named function of the node's library on a thread of this process; the only function served is
-' "kmeans" (KMeansDLL.dll's, see KMeansDLL.vb). Result sheets are kept by handle until written.
+' Stand-in for VMSDLLNode, the interop of the host's run server (not to be had here). startRuning loads
+' the node's library from the path given and runs its named function on a thread of this process; the
+' only function served is "kmeans" (stubs/KMeansDLL). Result sheets are kept by handle until written.
 Imports System.Diagnostics
 Imports System.Threading
 
@@ -36,10 +36,11 @@ Public Class vmsNodeRun
                            ByVal ifoFile As String, ByVal message As String, ByVal intArgs() As Integer, ByVal dblArgs() As Double, ByVal lngArgs() As Integer,
                            ByRef retVal As Integer, ByVal statusFile As String, ByVal answerFile As String, ByVal stopFile As String) Implements _vmsNodeRun.startRuning
         If funcName <> "kmeans" Then Throw New EntryPointNotFoundException(funcName & " is not in " & dllPath)
+        Dim library As Reflection.Assembly = Reflection.Assembly.LoadFrom(dllPath)
         IO.File.Delete(statusFile & ".finished")
         m_result = -1
         m_thread = New Thread(Sub()
-                                  Dim job As New KMeansDLL(ifoFile, statusFile, stopFile)
+                                  Dim job As Object = Activator.CreateInstance(library.GetType("KMeansDLL.KMeansDLL", True), ifoFile, statusFile, stopFile)
                                   m_result = job.run()
                                   If m_result = 0 Then m_sheets = New Integer() {addSheet(job.result), addSheet(job.clusterInfo)}
                                   IO.File.WriteAllText(statusFile & ".finished", m_result.ToString())
