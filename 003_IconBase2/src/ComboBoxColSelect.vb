@@ -42,15 +42,15 @@ Public Class ComboBoxColSelect
 
         Dim colNames() As String, i As Integer
         Dim colTypes() As Short, typeStr As String
-        Dim tableType As Integer, numRecord As Integer
+        Dim rowCount As Integer, colCount As Integer
 
         colNames = New String() {}
         colTypes = New Short() {}
         typeStr = ""
 
-        ' getDataSheetInfo fills tableType, numRecord and the parallel colNames and colTypes
-        ' arrays by reference; the loop below treats numRecord as the length of both arrays.
-        If Not vmsobj.getDataSheetInfo(tableID, tableType, numRecord, colNames, colTypes) Then
+        ' getDataSheetInfo fills rowCount, colCount and the parallel colNames and colTypes
+        ' arrays by reference; the loop below treats colCount as the length of both arrays.
+        If Not vmsobj.getDataSheetInfo(tableID, rowCount, colCount, colNames, colTypes) Then
             vmsobj.printMsgToVMS("入力テーブルが読み込めませんでした。")
             Return False
         End If
@@ -71,7 +71,7 @@ Public Class ComboBoxColSelect
             Tag.add(0)
         End If
 
-        For i = 0 To numRecord - 1
+        For i = 0 To colCount - 1
 
             If filterVAPCol(colTypes(i), filter) Then
                 Items.Add(colNames(i))
@@ -159,7 +159,6 @@ Public Class ComboBoxColSelect
         dgv.Columns(3).ReadOnly = False
 
         editName = SelectedItem.ToString()
-        dgv.Columns(3).ReadOnly = False
         dgv.RowsDefaultCellStyle.BackColor = Color.White
 
         For i = 0 To dgv.RowCount - 1

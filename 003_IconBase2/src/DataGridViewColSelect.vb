@@ -39,15 +39,15 @@ Public Class DataGridViewColSelect
         Dim typs() As Short = {}
         Dim str As String = ""
 
-        Dim numRecord As Integer
-        Dim tableType As Integer
+        Dim colCount As Integer
+        Dim rowCount As Integer
         Dim dtable As New DataTable
         Dim drow As DataRow
 
         Dim i As Integer
 
-        ' Fills cols and typs by reference; numRecord is used as the length of both arrays.
-        If Not vmsObj.getDataSheetInfo(tableID, tableType, numRecord, cols, typs) Then
+        ' Fills cols and typs by reference; colCount is used as the length of both arrays.
+        If Not vmsObj.getDataSheetInfo(tableID, rowCount, colCount, cols, typs) Then
             vmsObj.printMsgToVMS("入力テーブルが読み込めませんでした。")
             Return False
         End If
@@ -65,7 +65,7 @@ Public Class DataGridViewColSelect
         dtable.Columns.Add(colNames(2), System.Type.GetType("System.String"))
         dtable.Columns.Add(colNames(3), System.Type.GetType("System.Boolean"))
 
-        For i = 0 To numRecord - 1
+        For i = 0 To colCount - 1
             If filterVAPCol(typs(i), filter) Then
                 ' Type codes 1, 2 and 3 map to display labels; any other code that passes the
                 ' filter returns False before the grid is touched, leaving it as before.

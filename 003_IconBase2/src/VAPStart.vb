@@ -16,7 +16,7 @@ Public MustInherit Class VAPStart
     Protected MustOverride Function getIconImageName() As String
     Protected MustOverride Function getHelpContext() As String
     Protected MustOverride Sub getInput(ByRef nInput As Integer, ByRef inputNames As String(), ByRef inputChangeable As Boolean)
-    Protected MustOverride Sub getOutput(ByRef nOutput As Integer, ByRef outputtNames As String(), ByRef outputChangeable As Boolean)
+    Protected MustOverride Sub getOutput(ByRef nOutput As Integer, ByRef outputNames As String(), ByRef outputChangeable As Boolean)
     Protected MustOverride Function getVAPForm() As VAPForm
 
 
