@@ -14,7 +14,7 @@ Public Class IconBase2Tests
         Dim grid As New DataGridViewColSelect, all As New DataGridViewColSelect, combo As New ComboBoxColSelect
         Dim form As New Form
         form.Controls.AddRange({grid, all, combo})
-        Assert.True(grid.initialize(t.Host, 0, VAPCommon.VAPColFilter.NUM_AND_INT))
+        Assert.True(grid.initialize(t.Host, 0, VAPCommon.VAPColFilter.acfNumeric))
         Assert.Equal({"age", "score"}, Names(grid))
         Assert.True(all.initialize(t.Host, 0, VAPCommon.VAPColFilter.acfAllLabel))
         Assert.Equal({"name", "age", "score"}, Names(all))
@@ -33,9 +33,9 @@ Public Class IconBase2Tests
         Dim grid As New DataGridViewColSelect, combo As New ComboBoxColSelect
         Dim form As New Form
         form.Controls.AddRange({grid, combo})
-        grid.initialize(t.Host, 0, VAPCommon.VAPColFilter.NUM_AND_INT)
+        grid.initialize(t.Host, 0, VAPCommon.VAPColFilter.acfNumeric)
         TestHost.Check(grid, "age", "score")
-        combo.initialize(t.Host, 0, VAPCommon.VAPColFilter.NUM_AND_INT, False, grid)
+        combo.initialize(t.Host, 0, VAPCommon.VAPColFilter.acfNumeric, False, grid)
         Assert.Equal({False, True}, {grid.checked(0), grid.checked(1)})
         Assert.Equal(Color.LightGray, grid.Rows(0).DefaultCellStyle.BackColor)
         Assert.True(grid(3, 0).ReadOnly)

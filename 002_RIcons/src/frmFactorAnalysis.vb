@@ -16,7 +16,7 @@ Public Class frmFactorAnalysis
     ''' </summary>
     Public Overrides Function loadObject(ByRef vmsObj As Object, ByVal inputTableNames() As String, ByVal outputTableNames() As String) As Boolean
         MyBase.loadObject(vmsObj, inputTableNames, outputTableNames)
-        DataGridViewUseCol.initialize(m_vmsObj, 0, IconBase2.VAPCommon.VAPColFilter.NUM_AND_INT)
+        DataGridViewUseCol.initialize(m_vmsObj, 0, IconBase2.VAPCommon.VAPColFilter.acfNumeric)
 
         Dim i As Integer
         ' Every column starts out selected; readIfo may then replace this with the saved

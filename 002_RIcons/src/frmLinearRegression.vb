@@ -15,16 +15,16 @@ Public Class frmLinearRegression
         ' Column index 3 of this grid is the checkbox column that checkParameter, makeRScript and
         ' makeUnableToEditResponseSelectedeCol read by position.
         DataGridViewPredictor.initialize(m_vmsObj, 0 _
-                                         , VAPColFilter.NUM_AND_INT _
+                                         , VAPColFilter.acfNumeric _
                                          , New String() {"ID", "列名", "属性", "選択"})
 
-        If ComboBoxResponse.initialize(m_vmsObj, 0, VAPColFilter.NUM_AND_INT) = False Then
+        If ComboBoxResponse.initialize(m_vmsObj, 0, VAPColFilter.acfNumeric) = False Then
             m_vmsObj.printMsgToVMS("数値列がないため、線形回帰Rを実行できません。")
             Return False
         End If
 
         If ComboBoxWeight.initialize(m_vmsObj, 0 _
-                                      , VAPColFilter.NUM_AND_INT _
+                                      , VAPColFilter.acfNumeric _
                                       , True) = False Then
             m_vmsObj.printMsgToVMS("数値列がないため、線形回帰Rを実行できません。")
             Return False

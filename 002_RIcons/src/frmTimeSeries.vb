@@ -15,14 +15,14 @@ Public Class frmTimeSeries
         MyBase.loadObject(vmsObj, inputTableNames, outputTableNames)
 
         '説明変数の追加
-        If (DataGridViewColSelectPredictor.initialize(vmsObj, 0, VAPColFilter.typeNumeric, Nothing) = False) Then
+        If (DataGridViewColSelectPredictor.initialize(vmsObj, 0, VAPColFilter.acfNumeric, Nothing) = False) Then
             Me.m_vmsObj.printMsgToVMS("入力データの列情報の取得に失敗しました。")
             Return (False)
         End If
         ' The predictor grid is passed to the target combo's initialize, so the grid must be
         ' initialized first; a False from either picker makes loadObject fail after printing its
         ' message.
-        If (ComboBoxColSelectTarget.initialize(vmsObj, 0, VAPColFilter.typeNumeric, False, DataGridViewColSelectPredictor) = False) Then
+        If (ComboBoxColSelectTarget.initialize(vmsObj, 0, VAPColFilter.acfNumeric, False, DataGridViewColSelectPredictor) = False) Then
             Me.m_vmsObj.printMsgToVMS("数値列がないため、時系列分析Rを実行できません。")
             Return (False)
         End If

@@ -10,11 +10,9 @@ Public Module VAPCommon
     ''' 列フィルタ。列型は 1:文字列，2:整数，3:実数。
     ''' </summary>
     Public Enum VAPColFilter
-        NUM_AND_INT
         acfAllLabel
         acfString
         acfNumeric
-        typeNumeric
     End Enum
 
     ''' <summary>
