@@ -124,7 +124,7 @@ Public Class frmFactorAnalysis
     ''' <summary>
     ''' On any failure the controls are reset by initParam, so a partly restored state never
     ''' remains. This covers an unknown key value, a failed string-to-Decimal conversion or an
-    ''' out-of-range value, all of which reach L0 through On Error.
+    ''' out-of-range value, all of which reach ErrorHandler through On Error.
     ''' </summary>
     Private Function readIfo() As Boolean
         Dim index As Integer
@@ -132,7 +132,7 @@ Public Class frmFactorAnalysis
         Dim ret As String
         Dim temp As String = ""
         Dim temp2 As String = ""
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         If DataGridViewUseCol.readIfo(m_vmsObj, "対象列") = False Then
             initParam()
             Return False
@@ -194,13 +194,13 @@ Public Class frmFactorAnalysis
         End If
 
         ' A value that fails conversion, or falls below Minimum 1, raises an error and jumps to
-        ' L0.
+        ' ErrorHandler.
         ret = m_vmsObj.readInfoMsg("最大反復数", temp)
         NumericUpDownRep.Value = CType(temp, Decimal)
 
         Return True
 ' Reached only through the error jump, because the success path returns just above.
-L0:
+ErrorHandler:
         initParam()
         Return False
     End Function

@@ -78,13 +78,13 @@ Public Class frmLinearRegression
 
     ''' <summary>
     ''' Reads back the keys that writeIfo saves, in the same order. Any missing or unrecognised
-    ''' value, or any runtime error routed to L0, calls initParam, so a partly restored state never
-    ''' survives. The method and intercept strings must match writeIfo's strings exactly.
+    ''' value, or any runtime error routed to ErrorHandler, calls initParam, so a partly restored
+    ''' state never survives. The method and intercept strings must match writeIfo's strings exactly.
     ''' </summary>
     Private Function readIfo() As Boolean
         Dim str As String = ""
 
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
 
         If Not DataGridViewPredictor.readIfo(m_vmsObj, "説明変数") Then
             initParam()
@@ -133,7 +133,7 @@ Public Class frmLinearRegression
 
 ' Reached only through On Error, so a runtime error during the restore also ends in default
 ' settings.
-L0:
+ErrorHandler:
         initParam()
         Return False
     End Function
