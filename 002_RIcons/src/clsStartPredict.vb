@@ -21,7 +21,7 @@ Public Class clsStartPredict
     Public Sub initSet(ByVal vmsObj As Object)
         m_vmsObj = vmsObj
         Dim helpContext As String
-        Dim iconName As String = geticonimagename()
+        Dim iconName As String = getIconImageName()
         helpContext = getHelpContext()
         Dim nInput As Integer = 0
         Dim inputNames() As String = {}
@@ -87,7 +87,7 @@ Public Class clsStartPredict
     '===================================================================================================
     'privates
     '===================================================================================================
-    Protected Function geticonimagename() As String
+    Protected Function getIconImageName() As String
         Return "R.ico"
     End Function
 
@@ -140,9 +140,9 @@ Public Class clsStartPredict
                 Exit Sub
         End Select
 
-        ' The call is late-bound through Object, so each model class only needs a getpredictOutput
+        ' The call is late-bound through Object, so each model class only needs a getPredictOutput
         ' method with this signature.
-        clsStart.getpredictOutput(nOutput, outputNames, outputChangeable)
+        clsStart.getPredictOutput(nOutput, outputNames, outputChangeable)
     End Sub
 
     Private Function getModelInfo() As Boolean
@@ -150,19 +150,19 @@ Public Class clsStartPredict
         Dim modelpath As String = m_vmsObj.getInputFilePath(1).ToString
         ' Drops the last four characters and appends ".Rdata", so "fit.csv" becomes "fit.Rdata".
         Dim modelObjfile As String = modelpath.Substring(0, modelpath.Length - 4) + ".Rdata"
-        Dim inputnames() As String = {}
-        m_vmsObj.getColStrInfo(modelpath, 0, 1, inputnames)
+        Dim values() As String = {}
+        m_vmsObj.getColStrInfo(modelpath, 0, 1, values)
         ' The first string returned for position 0 of the model file is taken as the model type
         ' that drives the form and output selection.
-        m_modelType = inputnames(0)
+        m_modelType = values(0)
 
         If File.Exists(modelObjfile) Then
             m_modelPath = modelObjfile
         Else
             ' If no .Rdata file sits beside the model file, the model path is read from position 1
             ' of that file instead.
-            m_vmsObj.getColStrInfo(modelpath, 1, 1, inputnames)
-            m_modelPath = inputnames(0)
+            m_vmsObj.getColStrInfo(modelpath, 1, 1, values)
+            m_modelPath = values(0)
         End If
 
         Return True

@@ -255,14 +255,14 @@ ErrorHandler:
     ''' </summary>
     Public Overrides Function run() As Boolean
         Dim ret As Boolean = True
-        Dim resultObject As clsRInterface
+        Dim rInterface As clsRInterface
 
         Dim rdataPath As String = m_vmsObj.getOneTempFile.ToString
         writeIfo()
 
         Dim rscript As String = makeRScript()
 
-        resultObject = New clsRInterface(m_vmsObj)
+        rInterface = New clsRInterface(m_vmsObj)
 
         Dim rCommonScriptFile As String = m_vmsObj.getOneTempFile.ToString
         Dim i As Integer
@@ -286,16 +286,16 @@ ErrorHandler:
 
         ' Order matters: the process must be running before import, and export happens only after
         ' a successful execution.
-        resultObject.startRProcess()
-        resultObject.readVdt(rImportVariable, importVdtFile)
+        rInterface.startRProcess()
+        rInterface.readVdt(rImportVariable, importVdtFile)
 
-        If resultObject.execRCommandByRow(rscript) = True Then
-            resultObject.writeVdt(rExportVariable, exportVdtFile)
+        If rInterface.execRCommandByRow(rscript) = True Then
+            rInterface.writeVdt(rExportVariable, exportVdtFile)
             ret = True
         Else
             ret = False
         End If
-        resultObject.stopRProcess()
+        rInterface.stopRProcess()
 
         Return ret
     End Function
@@ -437,10 +437,8 @@ ErrorHandler:
     ''' Delegates entirely and returns its result unchanged.
     ''' </summary>
     Public Overrides Function predict(ByVal modelPath As String) As Boolean
-        Dim ret As Boolean
         Dim predo As New clsPredictFactorAnalysys()
-        ret = predo.predict(m_vmsObj, m_inputTableNames, m_outputTableNames, modelPath)
-        Return ret
+        Return predo.predict(m_vmsObj, m_inputTableNames, m_outputTableNames, modelPath)
     End Function
 
 End Class

@@ -236,12 +236,12 @@ ErrorHandler:
         '目的変数列ID
         Dim objVariable As Integer = ComboBoxResponse.selectedColID
         '説明変数列ID(複数）
-        Dim expVariableColName As New List(Of String)
+        Dim expVariableColID As New List(Of String)
         ' Collects the "ID" value of each checked row; these IDs become R column indexes into
         ' colnames(input1). For example, IDs 2 and 5 give predictorColID = c(2,5).
         For i As Integer = 0 To DataGridViewpredictor.RowCount - 1
             If DataGridViewpredictor.Item(3, i).Value Then
-                expVariableColName.Add(DataGridViewpredictor.Item("ID", i).Value.ToString)
+                expVariableColID.Add(DataGridViewpredictor.Item("ID", i).Value.ToString)
             End If
         Next
 
@@ -272,21 +272,21 @@ ErrorHandler:
         paramStr = quote(paramStr)
 
         'ファイル名
+        Dim outputFileName As String
         Dim RdataFileName As String
-        Dim modelBaseName As String
         ' The model file is placed next to the last output table file. Backslashes become forward
         ' slashes because the path is embedded in an R string literal, where a backslash starts an
         ' escape.
-        RdataFileName = m_vmsObj.getOutputVdtFile(m_outputTableNames.Count - 1).ToString.Replace("\", "/")
+        outputFileName = m_vmsObj.getOutputVdtFile(m_outputTableNames.Count - 1).ToString.Replace("\", "/")
         ' Drops the last four characters of the path and appends ".Rdata"; for example,
         ' "C:/t/res.abc" becomes "C:/t/res.Rdata".
-        modelBaseName = RdataFileName.Substring(0, RdataFileName.Length - 4) & ".Rdata"
+        RdataFileName = outputFileName.Substring(0, outputFileName.Length - 4) & ".Rdata"
 
         retStr &= <RScript>
 library(nnet)
 library(MASS)
 responseColID = <%= objVariable %>
-predictorColID = c(<%= Join(expVariableColName.ToArray, ",") %>)
+predictorColID = c(<%= Join(expVariableColID.ToArray, ",") %>)
 weightColID = <%= weightID %>
 dir = <%= paramStr %>
 
@@ -414,8 +414,8 @@ names(result3) = c("モデルID","ステップ","自由度の差","残差尤離�
         ' Runs in both branches, saving the model with the column names it needs. result4 reports
         ' the model type and the saved path as an output table.
         retStr &= <RScript>
-save(model,responseColName,predictorColName,file="<%= modelBaseName %>")
-result4 = data.frame(model="Multinomial Log-linear Models(multinom)",path="<%= modelBaseName %>")
+save(model,responseColName,predictorColName,file="<%= RdataFileName %>")
+result4 = data.frame(model="Multinomial Log-linear Models(multinom)",path="<%= RdataFileName %>")
 </RScript>.Value
 
         Return retStr
@@ -432,7 +432,7 @@ result4 = data.frame(model="Multinomial Log-linear Models(multinom)",path="<%= m
     ''' Reapplies the lock once the form is shown, after loadObject and readIfo may have restored
     ''' checks on the response row.
     ''' </summary>
-    Private Sub frmLinearRegression_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmLogisticRegression_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
         'コンボボックス選択済み列を操作不能にする（表示は白いが色をグレーにして選択を外す)
         makeUnableToEditResponseSelectedeCol()
     End Sub

@@ -251,17 +251,17 @@ Public Class frmRScript
             ifoPath.Replace("/", "\")
             Dim ifoInfo As New System.IO.FileInfo(ifoPath)
             Dim dirName As String = ifoInfo.DirectoryName
-            Dim serchName As String
+            Dim searchName As String
             If vmsObj.calledFromSysProc Then
-                serchName = "*.ifo"
+                searchName = "*.ifo"
             Else
                 ' Every capital R in the name becomes a wildcard, matched case-sensitively. For
                 ' example, "node.R.ifo" searches "node.*.ifo".
-                serchName = ifoInfo.Name.Replace("R", "*")
+                searchName = ifoInfo.Name.Replace("R", "*")
             End If
 
             Dim filepaths() As String
-            filepaths = System.IO.Directory.GetFiles(dirName, serchName)
+            filepaths = System.IO.Directory.GetFiles(dirName, searchName)
 
             ' No candidates gives "", which readIfo treats as "keep the defaults".
             If filepaths.Length < 1 Then
@@ -305,23 +305,23 @@ Public Class frmRScript
                 If str <> "" Then
                     ' Only the text between the first and the second "=" is used as the value.
                     ' Lines with keys not listed below are ignored.
-                    Dim paths2() As String = Split(str, "=")
-                    key = paths2(0)
+                    Dim keyValue() As String = Split(str, "=")
+                    key = keyValue(0)
 
                     Select Case key
                         Case "入力テーブル名"
-                            If paths2(1) = "" Then
+                            If keyValue(1) = "" Then
                                 ' An empty value gives a zero-length array instead of one empty
                                 ' name.
                                 ReDim inputTables(-1)
                             Else
-                                inputTables = Split(paths2(1), ",")
+                                inputTables = Split(keyValue(1), ",")
                             End If
                         Case "出力テーブル名"
-                            If paths2(1) = "" Then
+                            If keyValue(1) = "" Then
                                 ReDim outputTables(-1)
                             Else
-                                outputTables = Split(paths2(1), ",")
+                                outputTables = Split(keyValue(1), ",")
                             End If
                         Case "定義"
                             ' Skips the line after "定義=", which writeIfo fills with "$$$start".
@@ -451,10 +451,10 @@ Public Class frmRScript
             Dim sr As New System.IO.StreamReader(prefPath, System.Text.Encoding.GetEncoding(932))
             Dim Pref As New Dictionary(Of String, String)
             Dim str As String = sr.ReadLine
-            Dim paths() As String
+            Dim keyValue() As String
             While str IsNot Nothing
-                paths = Split(str, "=")
-                Pref.Add(paths(0), paths(1))
+                keyValue = Split(str, "=")
+                Pref.Add(keyValue(0), keyValue(1))
                 str = sr.ReadLine
             End While
             sr.Close()
@@ -743,7 +743,7 @@ Public Class frmRScript
     ''' box without moving the cursor. For example, with history {a,b,c} and the cursor at 3: Up
     ''' shows c, Up shows b, Down shows c, Down clears the box, and Up then shows b.
     ''' </summary>
-    Private Sub TextBoxOneLine_KeyDown1(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxOneLine.KeyDown
+    Private Sub TextBoxOneLine_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxOneLine.KeyDown
         Select Case e.KeyCode
             Case Keys.Enter
                 execOneLine()
@@ -990,15 +990,15 @@ Public Class frmRScript
             Exit Sub
         End If
 
-        Dim path As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo()
-        path.RedirectStandardInput = False
-        path.RedirectStandardOutput = False
+        Dim startInfo As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo()
+        startInfo.RedirectStandardInput = False
+        startInfo.RedirectStandardOutput = False
         ' Only standard error is redirected. UseShellExecute must be False for that redirection to
         ' work.
-        path.RedirectStandardError = True
-        path.UseShellExecute = False
-        path.CreateNoWindow = True
-        path.FileName = System.IO.Path.Combine(m_vmsObj.SystemCmd.ToString, "dataViewer\gv2client.exe")
+        startInfo.RedirectStandardError = True
+        startInfo.UseShellExecute = False
+        startInfo.CreateNoWindow = True
+        startInfo.FileName = System.IO.Path.Combine(m_vmsObj.SystemCmd.ToString, "dataViewer\gv2client.exe")
 
         Dim title As String = """" & m_vmsObj.getMyCaption(m_vmsObj.getMyIconKey, False).ToString & " --- データ&グラフビュー"""
         Dim icon As String = """" & System.IO.Path.Combine(m_vmsObj.systemIcon.ToString, "display_data_viewer.ico") & """"
@@ -1026,10 +1026,10 @@ Public Class frmRScript
         ' and the list ends with a space.
         Dim arg As String = <arg>-t <%= title %> -i <%= icon & " " %><%= dataPath %> -n <%= names %></arg>.Value
 
-        path.Arguments = arg
+        startInfo.Arguments = arg
 
         Dim p As System.Diagnostics.Process
-        p = System.Diagnostics.Process.Start(path)
+        p = System.Diagnostics.Process.Start(startInfo)
 
         'エラー出力が存在すれば表示。ビューアの終了を待たずに戻り、終了後にこの UI スレッドで表示する。
         p.StandardError.ReadToEndAsync().ContinueWith(

@@ -81,8 +81,8 @@ Public Class frmTimeSeries
     ''' accepts " 12" but CStr(12) is "12", and "03" fails the same way.
     ''' </summary>
     Private Function checkMAParam() As Boolean
-        Dim intervals() As String = {}
-        Dim availableColIndexes() As Short = {}
+        Dim colNames() As String = {}
+        Dim colTypes() As Short = {}
         Dim rowCount As Integer
         Dim colCount As Integer
         If (TextBoxMAInterval.Text Is Nothing OrElse TextBoxMAInterval.Text = "") Then
@@ -90,27 +90,27 @@ Public Class frmTimeSeries
             Return (False)
         End If
         ' Only rowCount from this call is used below, as the upper bound for every interval.
-        If (CBool(m_vmsObj.getDataSheetInfo(0, rowCount, colCount, intervals, availableColIndexes)) = False) Then
+        If (CBool(m_vmsObj.getDataSheetInfo(0, rowCount, colCount, colNames, colTypes)) = False) Then
             titledMsgBox("入力テーブルの情報を取得できませんでした。")
             Return (False)
         End If
 
         ' A doubled or trailing comma, as in "3,,5", produces an empty item that fails TryParse.
-        Dim splitkResult() As String = Split(TextBoxMAInterval.Text, ",")
+        Dim intervals() As String = Split(TextBoxMAInterval.Text, ",")
         Dim tmp As Integer
-        For i As Integer = 0 To splitkResult.Count - 1
-            If (Integer.TryParse(splitkResult(i), tmp) = False) Then
+        For i As Integer = 0 To intervals.Count - 1
+            If (Integer.TryParse(intervals(i), tmp) = False) Then
                 titledMsgBox("移動平均区間には正の整数値のみをカンマ区切りで指定してください")
                 Return (False)
             End If
-            tmp = CInt(splitkResult(i))
+            tmp = CInt(intervals(i))
             If (tmp < 1) Then
                 titledMsgBox("移動平均区間には正の整数値のみをカンマ区切りで指定してください")
                 Return (False)
             End If
             ' The round trip rejects leading zeros, signs and spaces that TryParse tolerates, so
             ' the text later pasted verbatim into the R script is plain digits.
-            If (CStr(tmp) <> splitkResult(i)) Then
+            If (CStr(tmp) <> intervals(i)) Then
                 titledMsgBox("移動平均区間には正の整数値のみをカンマ区切りで指定してください")
                 Return (False)
             End If
