@@ -7,11 +7,8 @@ Public Class clsPredictFactorAnalysys
     Public Function predict(ByVal vmsObj As Object, ByVal inputTableNames() As String, ByVal outputTableNames() As String, ByVal modelPath As String) As Boolean
         Dim success As Boolean = True
 
-        Dim temp_file As String = vmsObj.getOneTempFile.ToString
-
         Dim rScript As String = makeRScriptForpredict(modelPath)
         Dim R As New clsRInterface(vmsObj)
-        Dim tempfile As String = vmsObj.getOneTempFile.ToString()
 
         ' Drops one trailing Nothing slot left by a ReDim(n) array, which has n+1 elements, so
         ' {"a", Nothing} becomes {"a"}. Only the last element is checked.

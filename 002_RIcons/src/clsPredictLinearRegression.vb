@@ -3,12 +3,10 @@ Public Class clsPredictLinearRegression
     Function predict(ByVal vmsObj As Object, ByVal inputTableNames() As String, ByVal outputTableNames() As String, _
                      ByVal modelPath As String) As Boolean
         predict = True
-        Dim rScriptPath As String = vmsObj.getOneTempFile().ToString()
         Dim RScript As String = Me.makeRScriptForpredict(modelPath)
         Dim rInterface As New clsRInterface(vmsObj)
         Dim inputVdtPaths() As String, inputTableNames2() As String, outputVdtPaths() As String, _
         outputTableNames2() As String
-        Dim resultVdtPath As String = vmsObj.getOneTempFile().ToString()
         ' ReDim with upper bound n makes n+1 slots, so name arrays built that way end in a Nothing
         ' slot. One trailing Nothing is dropped so the count matches the real ports: for example,
         ' the five slots from ReDim(4) become four.

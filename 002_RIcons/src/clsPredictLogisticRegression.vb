@@ -14,16 +14,12 @@ Public Class clsPredictLogisticRegression
         Dim returnValue As Boolean = True
 
 
-        Dim inputVdtFile As String = vmsObj.getOneTempFile.ToString
-
         'Rスクリプトを作る
         Dim rscript As String = makeRScriptForpredict(modelPath)
 
         'RInterfaceのインスタンスを生成
 
         Dim rInterface As New clsRInterface(vmsObj)
-
-        Dim vdtfile As String = vmsObj.getOneTempFile.ToString()
 
         ' Start classes size name arrays with ReDim names(n), which gives n+1 slots. With one
         ' input the array has length 2 and a Nothing last slot, and dropping it leaves length 1.
@@ -79,7 +75,6 @@ Public Class clsPredictLogisticRegression
 
         Dim returnValue As String = ""
 
-        Dim rscript As XElement
         Dim scriptX As XElement
 
 
@@ -96,8 +91,7 @@ names(pred2) = paste(names(pred2),"確率",sep=".")
 result1 = data.frame(input1,pred1,pred2)
 </RScript>
 
-        rscript = scriptX
-        returnValue = rscript.Value
+        returnValue = scriptX.Value
 
         Return returnValue
     End Function

@@ -257,14 +257,12 @@ ErrorHandler:
         Dim ret As Boolean = True
         Dim rInterface As clsRInterface
 
-        Dim rdataPath As String = m_vmsObj.getOneTempFile.ToString
         writeIfo()
 
         Dim rscript As String = makeRScript()
 
         rInterface = New clsRInterface(m_vmsObj)
 
-        Dim rCommonScriptFile As String = m_vmsObj.getOneTempFile.ToString
         Dim i As Integer
         Dim importVdtFile(m_inputTableNames.Count - 1) As String
         Dim rImportVariable(m_inputTableNames.Count - 1) As String

@@ -184,14 +184,12 @@ ErrorHandler:
     ''' </summary>
     Public Overrides Function run() As Boolean
         Dim flg As Boolean = True
-        Dim tempFile As String = m_vmsObj.getOneTempFile.ToString
 
         writeIfo()
         Dim RScript As String = makeRScript()
 
         '''''' R プロセスの開始
         Dim rObj As New clsRInterface(m_vmsObj)
-        Dim tempFile4 As String = m_vmsObj.getOneTempFile.ToString
 
 
         ''' R の入力ファイルと出力ファイル

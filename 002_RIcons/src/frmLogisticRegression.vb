@@ -177,16 +177,12 @@ ErrorHandler:
         Dim rScript As String       'RのScript
         Dim retF As Boolean = True  '関数の戻り値
 
-        '一時ファイルの取得
-        Dim imgFileBase As String = m_vmsObj.getOneTempFile.ToString
         writeIfo()
 
         'Rのスクリプト生成
         rScript = makeRScript()
 
-        'データを書き出すファイルの準備
         Dim rproc As New clsRInterface(m_vmsObj)
-        Dim dataBasefileName As String = m_vmsObj.getOneTempFile.ToString
 
         '入力用/出力用変数テーブル名の管理情報の用意
         Dim inputVdtFiles(m_inputTableNames.Count - 1) As String

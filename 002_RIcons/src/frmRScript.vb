@@ -605,9 +605,6 @@ Public Class frmRScript
         Dim readDfList As List(Of String) = getInputRDataFrames()
         Dim outDfList As List(Of String) = getOutputRDataFrames()
         Dim iconKey As Short
-        Dim nInputTable As Short
-        Dim inputTables() As String
-        Dim caption As String
         Dim vmsPrjFlow As Object
 
         saveScript()
@@ -618,9 +615,6 @@ Public Class frmRScript
 
         'アイコン再定義情報設定
         iconKey = m_vmsObj.getMyIconKey
-        nInputTable = 0
-        ReDim inputTables(-1)
-        caption = ""
         ' A non-empty input list goes through the host object; an empty one goes straight to the
         ' flow object for this node.
         If readDfList.Count > 0 Then

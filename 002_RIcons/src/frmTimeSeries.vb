@@ -204,7 +204,6 @@ ERROR_RETURN:
     ''' </summary>
     Public Overrides Function run() As Boolean
         Dim result As Boolean = True
-        Dim tmpfile As String = Me.m_vmsObj.getOneTempFile.ToString
 
         'iniファイルの書き込み
         Call writeIfo()
@@ -216,7 +215,6 @@ ERROR_RETURN:
 
         '2. Rを実行するための情報
         Dim rIF As New clsRInterface(m_vmsObj)
-        Dim tmpoutput As String = Me.m_vmsObj.getOneTempFile.ToString
 
         '3. 入出力するテーブルのローカルファイルパスと、クラスにテーブルを書き込む変数名
         Dim inputFiles As String() = New String(m_inputTableNames.Count - 1) {}
