@@ -465,16 +465,16 @@ exitPoint:  ''実行が終了した後の処理
     '
     Private Function checkIfoFileExist() As Boolean
         '        ''VMSC側から引数として渡された.ifoファイルが存在するかチェック
-        Dim Bf As Boolean = False
+        Dim exists As Boolean = False
         Try
             ' Uses the same settings file as getIfoPath but without slash conversion; any error is
             ' printed and False is returned.
-            Bf = System.IO.File.Exists(m_vmsObj.getMyInfoFile().ToString())
+            exists = System.IO.File.Exists(m_vmsObj.getMyInfoFile().ToString())
         Catch ex As Exception
             print(ex.Message)
         End Try
 
-        Return Bf
+        Return exists
     End Function
 
     Private Function getStopFile() As String
