@@ -45,7 +45,6 @@ Public Class clsPredictLinearRegression
     End Function
     Private Function makeRScriptForpredict(ByVal modelPath As String) As String
         Dim RScriptDoc As XElement
-        Dim RScript As String = ""
         ' load() restores the objects saved in the model file. The script needs that file to
         ' define model and responseColName, and needs input1 to hold the predictor columns.
         RScriptDoc = _
@@ -59,7 +58,6 @@ names(result1)[ncol(input1)+1] = paste(responseColName,"予測",sep=".")
 </RScript>
         ' Value returns the element's text with XML escaping undone, so the embedded path reaches
         ' R as written.
-        RScript = RScriptDoc.Value
-        Return RScript
+        Return RScriptDoc.Value
     End Function
 End Class

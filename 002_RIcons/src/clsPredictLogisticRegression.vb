@@ -73,8 +73,6 @@ Public Class clsPredictLogisticRegression
 
     Private Function makeRScriptForpredict(ByVal modelPath As String) As String
 
-        Dim returnValue As String = ""
-
         Dim scriptX As XElement
 
 
@@ -91,9 +89,7 @@ names(pred2) = paste(names(pred2),"確率",sep=".")
 result1 = data.frame(input1,pred1,pred2)
 </RScript>
 
-        returnValue = scriptX.Value
-
-        Return returnValue
+        Return scriptX.Value
     End Function
 
 
